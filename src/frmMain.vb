@@ -123,7 +123,7 @@ Public Class frmMain
         MessageBox.Show(Environment.GetFolderPath(Environment.SpecialFolder.System))
 
         Dim inFile = txtFileName.Text
-        MessageBox.Show($"[{inFile}]" & vbCrLf & $"Length={inFile.Length}" & vbCrLf & $"FullPath={Path.GetFullPath(inFile)}")
+        MessageBox.Show($"[{inFile}]" & vbCrLf & $"Length={inFile.Length}")
 
         Dim inFileName As String = txtFileName.Text
         Dim str As String = ""
@@ -134,8 +134,6 @@ Public Class frmMain
 
         '入力ファイルが存在しない場合
         If Not File.Exists(txtFileName.Text) Then
-            Dim files() As String = Directory.GetFiles("C:\Hamlog")
-            MessageBox.Show(String.Join(vbCrLf, files))
             MessageBox.Show("入力ファイルが見つかりません。", "エラー発生")
             Exit Sub
         End If
@@ -147,7 +145,7 @@ Public Class frmMain
         outFolder = Path.GetDirectoryName(CsvReadFileName)
         Dim CsvWriteFileName = Path.Combine(outFolder, "HL_WW10k.csv")
         ' 「国設定」シートの旧コードから新コードへの対応を行うリストファイル名
-        Dim LookupFileName = Path.Combine(Path.GetDirectoryName(Process.GetCurrentProcess().MainModule.FileName), "CodeToZone.csv")
+        Dim LookupFileName = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CodeToZone.csv")
 
         If Not File.Exists(LookupFileName) Then
             MessageBox.Show("CodeToZone.csvファイルが見つかりません。")
