@@ -4,8 +4,8 @@ Imports Microsoft.VisualBasic.ApplicationServices
 Public Class StartTests
     <Fact>
     Public Sub StartOpensMainFormWithSavedFileNameAndDefaultMarks()
-        SaveSetting("InFileName", "/data/hamlog.csv")
-        SaveSetting("QslMark", "")
+        SaveAppSetting("InFileName", "/data/hamlog.csv")
+        SaveAppSetting("QslMark", "")
         Dim appType = GetType(frmMain).Assembly.GetType("HL_WW10k.My.MyApplication")
         Dim app = CType(Activator.CreateInstance(appType, True), WindowsFormsApplicationBase)
         appType.GetMethod("OnCreateMainForm", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(app, Nothing)

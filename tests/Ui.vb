@@ -48,7 +48,7 @@ Module Ui
         Return file
     End Function
 
-    Sub SaveSetting(key As String, value As String)
+    Sub SaveAppSetting(key As String, value As String)
         Dim conf = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None)
         conf.AppSettings.Settings.Remove(key)
         conf.AppSettings.Settings.Add(key, value)
