@@ -351,7 +351,7 @@ Public Class frmMain
 
             While Not parser.EndOfData
                 Dim fields As String() = parser.ReadFields()
-                If fields.Length >= 2 Then
+                If fields.Length >= 5 Then
                     Dim oldCode = fields(2).Trim()
                     If oldCode <> "" Then
                         ' OldPrefix, NewPrefix, ZoneNumber を結合して登録（重複はスルー）
