@@ -41,7 +41,7 @@ Public Class frmMain
     '**************************************************************************
     '　ファイル名テキストボックスのフォーカス離脱イベント
     '**************************************************************************
-    Private Sub txtFileName_Leave(sender As Object, e As EventArgs) Handles txtFileName.Leave, txtFileName.Leave
+    Private Sub txtFileName_Leave(sender As Object, e As EventArgs) Handles txtFileName.Leave
 
     End Sub
 
