@@ -125,10 +125,9 @@ Public Class frmMain
         Dim inFile = txtFileName.Text
         MessageBox.Show($"[{inFile}]" & vbCrLf & $"Length={inFile.Length}")
 
-        Dim inFileName As String = txtFileName.Text
         Dim str As String = ""
-        For i As Integer = 0 To inFileName.Length - 1
-            str &= $"{i}: {inFileName(i)} (U+{AscW(inFileName(i)).ToString("X4")})" & vbCrLf
+        For i As Integer = 0 To inFile.Length - 1
+            str &= $"{i}: {inFile(i)} (U+{AscW(inFile(i)).ToString("X4")})" & vbCrLf
         Next
         MessageBox.Show(str)
 
