@@ -353,7 +353,7 @@ Public Class frmMain
                 If fields.Length >= 5 Then
                     Dim oldCode = fields(2).Trim()
                     If oldCode <> "" Then
-                        ' OldPrefix, NewPrefix, ZoneNumber を結合して登録（重複はスルー）
+                        ' Entity, Zone, EntityName を結合して登録（重複はスルー）
                         Dim value = """" & fields(0).Trim() & """" & "," & Trim(fields(3)) & "," & Trim(fields(4))
                         ' Only the first row for a code is kept, and codes match
                         ' case-insensitively.
